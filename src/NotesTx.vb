@@ -208,7 +208,7 @@ Public Class NotesTx
         Dim nameLength As Int16 = BitConverter.ToInt16(rxPacket, 16)
         Dim textLength As Int16 = BitConverter.ToInt16(rxPacket, 18)
 
-        If nameLength + textLength + headerBytes.Length <> rxPacket.Length Then
+        If nameLength + textLength + headerBytes.Length + 1 <> rxPacket.Length Then
             Return ParseResult.Fail_Packet_Length_Incorrectly_Reported
         End If
 
