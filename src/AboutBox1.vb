@@ -60,7 +60,7 @@ Public NotInheritable Class AboutBox1
             Try
                 ' The computer name is quoted so a name with spaces stays one argument.
                 p.StartInfo.Arguments = "--extradata=" & ControlChars.Quote & SystemInformation.ComputerName & ControlChars.Quote
-                p.StartInfo.FileName = IO.Path.Combine(IO.Path.GetDirectoryName(Assembly.GetExecutingAssembly().GetName().CodeBase), "TurboActivate.exe")
+                p.StartInfo.FileName = IO.Path.Combine(IO.Path.GetDirectoryName(New Uri(Assembly.GetExecutingAssembly().GetName().CodeBase).LocalPath), "TurboActivate.exe")
                 ' Without this, Exited is never raised and the dialog would not refresh after the
                 ' wizard closes.
                 p.EnableRaisingEvents = True

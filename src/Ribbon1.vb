@@ -51,6 +51,7 @@ Public Class Ribbon1
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(Ribbon1))
+        Dim RibbonDialogLauncherImpl1 As Microsoft.Office.Tools.Ribbon.RibbonDialogLauncher = Me.Factory.CreateRibbonDialogLauncher
         Me.Tab1 = Me.Factory.CreateRibbonTab
         Me.gpStatus = Me.Factory.CreateRibbonGroup
         Me.tbtnEnabled = Me.Factory.CreateRibbonToggleButton
@@ -82,6 +83,7 @@ Public Class Ribbon1
         '
         'gpStatus
         '
+        Me.gpStatus.DialogLauncher = RibbonDialogLauncherImpl1
         Me.gpStatus.Items.Add(Me.tbtnEnabled)
         Me.gpStatus.Items.Add(Me.btnLog)
         Me.gpStatus.Items.Add(Me.btnNetwork)

@@ -57,13 +57,7 @@ Public Class HostTests
             Receive(listener, Function(n) True)
             w.Close()
             Assert.Equal(ThisAddIn.Status.Quitting, AddIn(w).BroadcastStatus)
-            ' What was on its way is drained; then nothing more comes.
-            Threading.Thread.Sleep(300)
-            While listener.Available > 0
-                listener.Receive(Nothing)
-            End While
-            listener.Client.ReceiveTimeout = 1000
-            Assert.Throws(Of Net.Sockets.SocketException)(Function() listener.Receive(Nothing))
+            AssertSilent(listener)
         End Using
     End Sub
 End Class
