@@ -1,3 +1,4 @@
+' Part of the stand-in PowerPoint (stubs/PowerPoint): reads the deck file it opens.
 Imports System.Text.RegularExpressions
 Imports Microsoft.Office.Core
 Imports Microsoft.Office.Interop.PowerPoint
