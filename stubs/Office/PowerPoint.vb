@@ -132,33 +132,14 @@ Namespace Microsoft.Office.Interop.PowerPoint
     End Class
 
     Public Class Slides
-        Implements IEnumerable(Of Slide)
-        Private ReadOnly _slides As New List(Of Slide)
-
-        Public Sub Add(slide As Slide)
-            _slides.Add(slide)
-        End Sub
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return _slides.Count
-            End Get
-        End Property
+        Inherits List(Of Slide)
 
         ''' <summary>Slides are numbered from 1.</summary>
-        Default Public ReadOnly Property Item(index As Integer) As Slide
+        Default Public Shadows ReadOnly Property Item(index As Integer) As Slide
             Get
-                Return _slides(index - 1)
+                Return MyBase.Item(index - 1)
             End Get
         End Property
-
-        Public Function GetEnumerator() As IEnumerator(Of Slide) Implements IEnumerable(Of Slide).GetEnumerator
-            Return _slides.GetEnumerator()
-        End Function
-
-        Private Function GetEnumerator1() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return GetEnumerator()
-        End Function
     End Class
 
     Public Class Slide

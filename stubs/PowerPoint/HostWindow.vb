@@ -46,16 +46,20 @@ Public Class HostWindow
                                 slide.Text = pres.Name & ": no slides"
                                 Return
                             End If
-                            Dim number As Integer = If(pres.SlideShowWindow Is Nothing, 1, pres.SlideShowWindow.View.CurrentShowPosition)
-                            slide.Text = String.Format("{0}: slide {1} of {2}{3}", pres.Name, number, pres.Slides.Count, If(pres.SlideShowWindow Is Nothing, "", " (slide show)"))
-                            notes.Text = pres.Slides(number).NotesPage.Shapes(2).TextFrame.TextRange.Text.Replace(vbCr, vbCrLf)
+                            Dim running = pres.SlideShowWindow
+                            Dim number As Integer = If(running Is Nothing, 1, running.View.CurrentShowPosition)
+                            slide.Text = String.Format("{0}: slide {1} of {2}{3}", pres.Name, number, pres.Slides.Count, If(running Is Nothing, "", " (slide show)"))
+                            ' Set only on a change, so the timer keeps the reader's place in the notes.
+                            Dim text As String = pres.Slides(number).NotesPage.Shapes(2).TextFrame.TextRange.Text.Replace(vbCr, vbCrLf)
+                            If notes.Text <> text Then notes.Text = text
                         End Sub)
 
         Dim show As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .AutoSize = True}
         show.Controls.Add(ShowButton("FromBeginning", "From Beginning", Sub() PowerPoint.ActivePresentation.SlideShowSettings.Run()))
-        show.Controls.Add(ShowButton("NextSlide", "Next", Sub() PowerPoint.ActivePresentation.SlideShowWindow.View.Next()))
-        show.Controls.Add(ShowButton("PreviousSlide", "Previous", Sub() PowerPoint.ActivePresentation.SlideShowWindow.View.Previous()))
-        show.Controls.Add(ShowButton("EndShow", "End Show", Sub() PowerPoint.ActivePresentation.SlideShowWindow.View.Exit()))
+        ' Next, Previous and End Show do nothing while no show runs.
+        show.Controls.Add(ShowButton("NextSlide", "Next", Sub() PowerPoint.ActivePresentation.SlideShowWindow?.View.Next()))
+        show.Controls.Add(ShowButton("PreviousSlide", "Previous", Sub() PowerPoint.ActivePresentation.SlideShowWindow?.View.Previous()))
+        show.Controls.Add(ShowButton("EndShow", "End Show", Sub() PowerPoint.ActivePresentation.SlideShowWindow?.View.Exit()))
 
         Controls.Add(notes)
         Controls.Add(slide)
@@ -81,11 +85,7 @@ Public Class HostWindow
 
     Private Function ShowButton(name As String, label As String, action As Action) As Button
         Dim b As New Button With {.Name = name, .Text = label, .AutoSize = True}
-        AddHandler b.Click, Sub()
-                                ' Next, Previous and End Show do nothing while no show runs.
-                                If PowerPoint.ActivePresentation.SlideShowWindow IsNot Nothing OrElse name = "FromBeginning" Then action()
-                                RefreshControls()
-                            End Sub
+        AddHandler b.Click, Sub() Perform(action)
         Return b
     End Function
 
