@@ -1,7 +1,7 @@
 Imports System.Net
 
 ''' <summary>
-''' One entry per IPv4 address. Gateway stays Nothing when the adapter reports none.
+''' One entry per IPv4 address. Gateway stays Nothing when the adapter reports no IPv4 gateway.
 ''' </summary>
 Public Class IPProperties
     Public IP As IPAddress
@@ -53,9 +53,8 @@ Module NetworkHelpers
                         x.SubnetMask = Add.IPv4Mask
 
                         If properties.GatewayAddresses.Count > 0 Then
-                            ' Only the first gateway is kept, and GatewayAddresses is not filtered
-                            ' by address family.
-                            x.Gateway = properties.GatewayAddresses(0).Address
+                            ' Only the first IPv4 gateway is kept; an adapter may list IPv6 ones too.
+                            x.Gateway = properties.GatewayAddresses.FirstOrDefault(Function(g) g.Address.AddressFamily = Net.Sockets.AddressFamily.InterNetwork)?.Address
                         End If
 
                         adapterlist.Add(x)

@@ -225,9 +225,11 @@ Public Class Ribbon1
 
     Dim LastClickedEnable As Date = Now 'Time when the Enable button was last clicked
     Private Sub tbnEnabled_Click(sender As Object, e As RibbonControlEventArgs) Handles tbtnEnabled.Click
-        ' Clicks that come within 500 ms of the last handled click are dropped. LastClickedEnable
-        ' starts at construction time, so clicks in the first half second are dropped too.
+        ' Clicks that come within 500 ms of the last handled click are dropped, and the toggle is
+        ' set back to the broadcast's state. LastClickedEnable starts at construction time, so
+        ' clicks in the first half second are dropped too.
         If LastClickedEnable + TimeSpan.FromMilliseconds(500) > Now Then
+            UpdateEnabledButton()
             Exit Sub
         End If
         If tbtnEnabled.Checked Then
@@ -463,8 +465,9 @@ Public Class Ribbon1
                     End If
 
                 Next
-            Catch
-
+            Catch ex As Exception
+                MsgBox("Couldn't read the notes " & ex.Message, MsgBoxStyle.OkOnly, "zalbeRia Add-in for PowerPoint")
+                Exit Sub
             End Try
 
             Try

@@ -35,10 +35,13 @@ Public NotInheritable Class ThisAddIn
         state_justloaded = False
     End Sub
     Public Shared Sub AddLog(newlogentry As String)
-        Log.Add("[" & Now & "] " & newlogentry)
+        SyncLock Log
+            Log.Add("[" & Now & "] " & newlogentry)
+        End SyncLock
     End Sub
     Private Sub ThisAddIn_Shutdown() Handles Me.Shutdown
         My.Settings.Save()
+        timerSlideNumberCheck.Dispose()
         ' Must come before StopBroadcast so that the stop event does not turn the state back to
         ' Stopped.
         BroadcastStatus = Status.Quitting
@@ -222,6 +225,9 @@ Public NotInheritable Class ThisAddIn
             Exit Sub
         End If
 
+        ' The one-second timer calls this on another thread; the lock keeps the two from filling N
+        ' at once.
+        Threading.Monitor.Enter(N)
         Try
             Dim currentpos As Integer
             currentpos = Wn.View.CurrentShowPosition
@@ -244,6 +250,8 @@ Public NotInheritable Class ThisAddIn
             BroadcastQ.Enqueue(N.CreatePacket())
         Catch ex As Exception
 
+        Finally
+            Threading.Monitor.Exit(N)
         End Try
     End Sub
     ''' <summary>
@@ -266,7 +274,7 @@ Public NotInheritable Class ThisAddIn
         Next
         If Not foundnotesplaceholder Then
             For Each shape As PowerPoint.Shape In NotesPage.Shapes ' try again and process slide number shapes
-                If shape.TextFrame.HasText And (Not ShapeIsSlideNumberPlaceholder(shape)) Then
+                If shape.HasTextFrame AndAlso shape.TextFrame.HasText And (Not ShapeIsSlideNumberPlaceholder(shape)) Then
                     txt += GetFormattedShapeText(shape)
                 End If
             Next

@@ -9,6 +9,7 @@ Public Class mytimer
         ' The interval is in milliseconds.
         Me._timer = New Timer(1000)
         AddHandler Me._timer.Elapsed, AddressOf Me.Handler
+        Me._timer.Start()
     End Sub
 #End Region
 #Region "Internal functions"

@@ -40,6 +40,10 @@ Public Class HostTests
             Assert.Equal(Expired, p.Text)
             Click(w, "NextSlide")
             Assert.Equal(2, Receive(listener, Function(n) n.Position <> 1).Position)
+            ' Without its notes placeholder, a notes page still holds the slide image, which has no text.
+            w.PowerPoint.ActivePresentation.Slides(3).NotesPage.Shapes.RemoveAll(Function(s) s.Name.StartsWith("Notes Placeholder"))
+            Click(w, "NextSlide")
+            Assert.Equal(3, Receive(listener, Function(n) n.Position <> 2).Position)
             Click(w, "EndShow")
             Receive(listener, Function(n) n.ShowState = State.Connected_No_Show)
             w.Close()
