@@ -199,7 +199,7 @@ Public Class Ribbon1
     Private Sub Ribbon1_Load(sender As Object, e As RibbonUIEventArgs) Handles MyBase.Load
         ' Item labels are the digits 1 to 8. The channel handler parses them back to numbers, so
         ' they must stay numeric.
-        For i As Integer = 1 To 8
+        For i As Integer = 1 To ThisAddIn.MAXCHANNELS
             ddChannel.Items.Add(Me.Factory.CreateRibbonDropDownItem())
             ddChannel.Items.Last.Label = i.ToString
         Next
@@ -224,7 +224,7 @@ Public Class Ribbon1
     End Sub
 
     Dim LastClickedEnable As Date = Now 'Time when the Enable button was last clicked
-    Private Sub tbnEnabled_Click(sender As Object, e As RibbonControlEventArgs) Handles tbtnEnabled.Click
+    Private Sub tbtnEnabled_Click(sender As Object, e As RibbonControlEventArgs) Handles tbtnEnabled.Click
         ' Clicks that come within 500 ms of the last handled click are dropped, and the toggle is
         ' set back to the broadcast's state. LastClickedEnable starts at construction time, so
         ' clicks in the first half second are dropped too.
@@ -286,9 +286,9 @@ Public Class Ribbon1
     ''' </summary>
     Private Sub determineshapetype(sender As Object, e As RibbonControlEventArgs)
         Dim TempStr As String
-        Dim slidenumberr As Short
+        Dim slidenumber As Short
         Dim groupitemcounter As Integer
-        slidenumberr = CShort(Globals.ThisAddIn.Application.ActiveWindow.Selection.SlideRange.SlideNumber)
+        slidenumber = CShort(Globals.ThisAddIn.Application.ActiveWindow.Selection.SlideRange.SlideNumber)
 
         For j As Integer = 1 To Globals.ThisAddIn.Application.ActiveWindow.Selection.SlideRange.Shapes.Count ' go through all shapes on current slide
             With Globals.ThisAddIn.Application.ActiveWindow.Selection.SlideRange.Shapes(j)
