@@ -453,7 +453,7 @@ Public Class Ribbon1
 
                             'Determine number of words
                             s = s.Replace(vbCrLf, " ")
-                            Dim words As String() = s.ToString.Split(New Char() {" "c})
+                            Dim words As String() = s.Split(New Char() {" "c})
                             numWords += words.Count
 
                         Else 'There are no notes; add a marker

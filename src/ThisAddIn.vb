@@ -232,12 +232,10 @@ Public NotInheritable Class ThisAddIn
             Dim currentpos As Integer
             currentpos = Wn.View.CurrentShowPosition
 
-            Dim previous_text As String = N.Text
             ' Cleared first so a slide without notes sends empty text instead of the previous
             ' slide's notes.
             N.Text = String.Empty
             N.Position = currentpos
-            Dim noteslog As String = ""
 
             Dim currentslide As PowerPoint.Slide = Wn.View.Slide
             ' A slide with no notes page still sends a packet so the position update reaches
@@ -438,7 +436,7 @@ Public NotInheritable Class ThisAddIn
                 broadcast = New Byte(3) {}
 
                 For i = 0 To 4 - 1
-                    broadcast(i) = CType((ip(i) And subnet(i)) Or (Not subnet(i)), Byte)
+                    broadcast(i) = (ip(i) And subnet(i)) Or (Not subnet(i))
                 Next
 
                 Dim broadcastAddress = New System.Net.IPAddress(broadcast)
@@ -505,7 +503,7 @@ Public NotInheritable Class ThisAddIn
         ' The same exception repeats every slice for each endpoint, so only a change of error text
         ' is logged. Identical repeats leave the log unchanged.
         If ex.ToString <> broadcastLastError Then
-            AddLog("UDP Broadcaster: Error - " & ex.ToString & vbNewLine & ex.Message.ToString)
+            AddLog("UDP Broadcaster: Error - " & ex.ToString & vbNewLine & ex.Message)
             broadcastLastError = ex.ToString
         End If
     End Sub

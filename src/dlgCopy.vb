@@ -80,7 +80,7 @@ Public Class dlgCopy
                             tmpstr = tmpstr.Replace(vbCrLf, " ")
                             ' Repeated spaces produce empty pieces that are counted: "a  b" counts
                             ' 3.
-                            Dim tmparray = tmpstr.ToString.Split(" "c)
+                            Dim tmparray = tmpstr.Split(" "c)
                             cWords = cWords + tmparray.Count
                         Else
                             myCbString.Append(vbCrLf)
