@@ -45,22 +45,22 @@ Module NetworkHelpers
 
                 ' An adapter with several IPv4 addresses yields several entries with the same Name
                 ' and Gateway.
-                For Each Add As Net.NetworkInformation.UnicastIPAddressInformation In properties.UnicastAddresses
-                    If Add.Address.AddressFamily = Net.Sockets.AddressFamily.InterNetwork Then
-                        Dim x As New IPProperties
-                        x.Name = nic.Name
-                        x.IP = Add.Address
-                        x.SubnetMask = Add.IPv4Mask
+                For Each address As Net.NetworkInformation.UnicastIPAddressInformation In properties.UnicastAddresses
+                    If address.Address.AddressFamily = Net.Sockets.AddressFamily.InterNetwork Then
+                        Dim entry As New IPProperties
+                        entry.Name = nic.Name
+                        entry.IP = address.Address
+                        entry.SubnetMask = address.IPv4Mask
 
                         If properties.GatewayAddresses.Count > 0 Then
                             ' Only the first IPv4 gateway is kept; an adapter may list IPv6 ones too.
-                            x.Gateway = properties.GatewayAddresses.FirstOrDefault(Function(g) g.Address.AddressFamily = Net.Sockets.AddressFamily.InterNetwork)?.Address
+                            entry.Gateway = properties.GatewayAddresses.FirstOrDefault(Function(g) g.Address.AddressFamily = Net.Sockets.AddressFamily.InterNetwork)?.Address
                         End If
 
-                        adapterlist.Add(x)
+                        adapterlist.Add(entry)
 
                         ' Debug.WriteLine only runs in builds with DEBUG defined.
-                        Debug.WriteLine(String.Format("Found IPv4 Adapter: {0}, IP: {1}, Subnet: {2}, Gateway: {3}", x.Name, x.IP, x.SubnetMask, If(x.Gateway Is Nothing, "-", x.Gateway.ToString)))
+                        Debug.WriteLine(String.Format("Found IPv4 Adapter: {0}, IP: {1}, Subnet: {2}, Gateway: {3}", entry.Name, entry.IP, entry.SubnetMask, If(entry.Gateway Is Nothing, "-", entry.Gateway.ToString)))
                     End If
                 Next
 

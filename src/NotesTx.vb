@@ -197,7 +197,7 @@ Public Class NotesTx
 
         ' This length check comes before the reads at offsets 16, 18 and 20, keeping them inside
         ' the array.
-        If rxPacket.Length < 30 Then
+        If rxPacket.Length < headerBytes.Length Then
             Return ParseResult.Fail_Packet_Header_Missing
         End If
 
@@ -219,8 +219,8 @@ Public Class NotesTx
         _Count = BitConverter.ToInt16(rxPacket, 14)
         _Channel = BitConverter.ToInt16(rxPacket, 20)
 
-        _Name = Encoding.UTF8.GetString(rxPacket, 30, nameLength)
-        _Text = Encoding.UTF8.GetString(rxPacket, 30 + nameLength, textLength)
+        _Name = Encoding.UTF8.GetString(rxPacket, headerBytes.Length, nameLength)
+        _Text = Encoding.UTF8.GetString(rxPacket, headerBytes.Length + nameLength, textLength)
 
         _LastTimeStamp = Now
         _HasReceived = True
